@@ -183,6 +183,24 @@ Partial Public Class WrapPrintImageControl
         Me.SetPageSettings(doc.DefaultPageSettings)
     End Sub
 
+    ''' <summary>
+    ''' drawBounds is derived as PrintPageEventArgs.MarginBounds is, so PrintPage's rectangle has
+    ''' its size. The limits follow in the order SetContext uses.
+    ''' </summary>
+    Public Sub SetPageSettings(ByVal settings As PageSettings)
+        Me.pageBounds = settings.Bounds
+        Me.pageMargins = settings.Margins
+        Me.drawBounds = New Rectangle(pageMargins.Left, pageMargins.Top, _
+                                      pageBounds.Width - (pageMargins.Left + pageMargins.Right), _
+                                      pageBounds.Height - (pageMargins.Top + pageMargins.Bottom))
+
+        Me.CalcMaxOverlapWidth()
+        Me.CalcMaxPageCount()
+        Me.CalcMaxSplitCount()
+        Me.CalcMaxFrameCount()
+        Me.RefreshDrawingContext()
+    End Sub
+
     Public Sub RefreshDrawingContext()
         Me.CalcDisplayPageRect()
         Me.CalcPageDrawingContext()
@@ -335,6 +353,59 @@ Partial Public Class WrapPrintImageControl
         splitCount = Int(System.Math.Sqrt(ratio / pageCount)) + 1
     End Sub
 
+
+    ''' <summary>
+    ''' The pageCount sheets stand side by side at the one scale that fits them all in the control.
+    ''' displayPageRect is the first sheet, and displayDrawRect is drawBounds inside it.
+    ''' </summary>
+    Private Sub CalcDisplayPageRect()
+        Me.displayPageRect = RectangleF.Empty
+        Me.displayDrawRect = RectangleF.Empty
+        If Me.pageBounds.Width <= 0 OrElse Me.pageBounds.Height <= 0 OrElse Me.pageCount <= 0 Then
+            Exit Sub
+        End If
+
+        Dim areaWidth As Single = Me.Width - DISPLAY_HORIZONTAL_MARGIN * 2 - DISPLAY_INTERVAL_BETWEEN_PAGES * (Me.pageCount - 1)
+        Dim areaHeight As Single = Me.Height - DISPLAY_VERTICAL_MARGIN * 2
+        Dim scale As Single = Math.Min(areaWidth / (Me.pageBounds.Width * Me.pageCount), areaHeight / Me.pageBounds.Height)
+        If scale <= 0 Then Exit Sub
+
+        Me.displayPageRect = New RectangleF(DISPLAY_HORIZONTAL_MARGIN, DISPLAY_VERTICAL_MARGIN, _
+                                            Me.pageBounds.Width * scale, Me.pageBounds.Height * scale)
+        Me.displayDrawRect = New RectangleF(Me.displayPageRect.Left + Me.drawBounds.Left * scale, _
+                                            Me.displayPageRect.Top + Me.drawBounds.Top * scale, _
+                                            Me.drawBounds.Width * scale, Me.drawBounds.Height * scale)
+    End Sub
+
+    ''' <summary>
+    ''' Sets the strip slot, the strip height at which frameCount frames hold the whole image (never
+    ''' above the slot), the source widths per frame and the sheets that get a frame.
+    ''' </summary>
+    Private Sub CalcPageDrawingContext()
+        Me.maxDrawPage = 0
+        If Me.drawImage Is Nothing OrElse Me.drawBounds.Width <= 0 OrElse Me.frameCount <= 0 Then
+            Exit Sub
+        End If
+
+        Me.oneFrameRect = New RectangleF(0, 0, Me.drawBounds.Width, CSng(Me.drawBounds.Height / Me.splitCount))
+
+        ' n whole frames that each add width less overlap, then the last, possibly partial, one.
+        ' The same rule as CalcMaxFrameCount, so at maxFrameCount the strip fills its slot.
+        Dim n As Integer = CInt(Math.Ceiling(Me.frameCount)) - 1
+        Dim imageLength As Double = n * (Me.drawBounds.Width - Me.overlapWidth) + (Me.frameCount - n) * Me.drawBounds.Width
+        If Me.overlap_go_round Then
+            imageLength -= Me.overlapWidth
+        End If
+        Me.frameDrawHeight = CSng(Math.Min(imageLength / Me.imageRatio, Me.oneFrameRect.Height))
+        Me.frameMarginHeight = Me.oneFrameRect.Height - Me.frameDrawHeight
+
+        Dim toImage As Double = Me.imageHeight / Me.frameDrawHeight
+        Me.imageWidthPerFrame = CSng(Me.drawBounds.Width * toImage)
+        Me.overlapWidthPerFrame = CSng(Me.overlapWidth * toImage)
+
+        ' DrawPage puts frame p + pageCount * (s - 1) on sheet p.
+        Me.maxDrawPage = Math.Min(Me.pageCount, n + 1)
+    End Sub
 
     Public Function GetPrintableMaxPage() As Integer
         Return maxDrawPage
