@@ -247,6 +247,17 @@ Public Class Registration
         databytes = BitConverter.GetBytes(d.Ticks)
         Return enc_shfit_rnd(databytes, System.Text.Encoding.UTF8.GetBytes(DATE_ENC_KEY), DATE_ENC_MASK)
     End Function
+    ''' <summary>
+    ''' Reads back a date_enc result. False when it does not decode with the date key and mask.
+    ''' </summary>
+    Friend Shared Function date_dec(ByVal enc_date As String, ByRef oDate As Date) As Boolean
+        Dim data As Byte() = Nothing
+        If dec(enc_date, DATE_ENC_LENGTH, DATE_ENC_KEY, DATE_ENC_MASK, data) <> ValidationResult.Valid Then
+            Return False
+        End If
+        oDate = New Date(BitConverter.ToInt64(data, 0))
+        Return True
+    End Function
     Public Enum ValidationResult
         Valid
         InvalidBase64

@@ -64,6 +64,33 @@ Partial Public Class RegistrationChecker
         End If
         Return True
     End Function
+    ''' <summary>
+    ''' Leaves phase Registered, Trial (with expireDate set) or Expired. The first start stores
+    ''' today in doi as the start of the trial.
+    ''' </summary>
+    Private Shared Sub init()
+        If Registration.ValidateRegistrationCode(My.Settings.RegistrationKeyCode) = Registration.ValidationResult.Valid Then
+            phase = RegistrationPhase.Registered
+            Return
+        End If
+
+        If My.Settings.ini = NOTYET_INI Then
+            My.Settings.doi = Registration.date_enc(DateTime.Now)
+            My.Settings.ini = DONE_INI
+            My.Settings.Save()
+        ElseIf My.Settings.ini <> DONE_INI Then
+            phase = RegistrationPhase.Expired
+            Return
+        End If
+
+        Dim startDate As Date
+        If Not Registration.date_dec(My.Settings.doi, startDate) Then
+            phase = RegistrationPhase.Expired
+            Return
+        End If
+        expireDate = startDate.AddDays(TRIAL_DAYS)
+        phase = RegistrationPhase.Trial
+    End Sub
     Public Enum RegistrationPhase
         Initialize
         Trial
