@@ -112,7 +112,7 @@ Public Class WrapPrintContext
             End If
 
             ' 列数を並べた時のページ数を求める。
-            Dim realFrame As Integer = _1pageCount \ realSplit * realSplit
+            Dim realFrame As Integer = (_1pageCount \ realSplit) * realSplit
 
             Dim realPageCount As Integer = realFrame \ realSplit
 
