@@ -45,6 +45,20 @@ Friend Class Dialogs
         Next
     End Sub
 
+    ''' <summary>
+    ''' Fills a dialog, then presses its button named or labelled key. Any other window, such as a
+    ''' message box after it, is closed.
+    ''' </summary>
+    Public Shared Sub Press(ByVal f As Form, ByVal key As String, ByVal fill As Action)
+        Dim button As Button = Find(Of Button)(f, key)
+        If button Is Nothing Then
+            f.Close()
+            Return
+        End If
+        fill()
+        button.PerformClick()
+    End Sub
+
     ''' <summary>The first control of type T under parent whose Text or Name is key, or Nothing.</summary>
     Public Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal key As String) As T
         For Each c As Control In parent.Controls

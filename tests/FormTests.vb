@@ -29,14 +29,8 @@ Public Class FormTests
     ''' <summary>Picks file in the image dialog opened by the 画像設定... button.</summary>
     Private Sub OpenImage(ByVal file As String)
         dialogs.Run(AddressOf form.ImageSetupButton.PerformClick, _
-            Sub(f)
-                If Dialogs.Find(Of Button)(f, "Open") Is Nothing Then
-                    f.Close()
-                    Return
-                End If
-                f.Controls.OfType(Of ComboBox)().Single(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
-                Dialogs.Find(Of Button)(f, "Open").PerformClick()
-            End Sub)
+            Sub(f) Dialogs.Press(f, "Open", _
+                Sub() f.Controls.OfType(Of ComboBox)().Single(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = file))
     End Sub
 
     ''' <summary>Types text into a box and waits for the box to raise its change.</summary>
@@ -126,17 +120,13 @@ Public Class FormTests
         Dim landscapeBounds As Rectangle = form.WrapPrinter.GetPrintBounds()
 
         dialogs.Run(AddressOf form.PageSetupButton.PerformClick, _
-            Sub(f)
-                If Dialogs.Find(Of Button)(f, "button_ok") Is Nothing Then
-                    f.Close()
-                    Return
-                End If
-                Dialogs.Find(Of RadioButton)(f, "radio_portrait").Checked = True
-                For Each side As String In {"left", "right", "top", "bottom"}
-                    Dialogs.Find(Of TextBox)(f, "textbox_" & side).Text = "0"
-                Next
-                Dialogs.Find(Of Button)(f, "button_ok").PerformClick()
-            End Sub)
+            Sub(f) Dialogs.Press(f, "button_ok", _
+                Sub()
+                    Dialogs.Find(Of RadioButton)(f, "radio_portrait").Checked = True
+                    For Each side As String In {"left", "right", "top", "bottom"}
+                        Dialogs.Find(Of TextBox)(f, "textbox_" & side).Text = "0"
+                    Next
+                End Sub))
 
         Dim settings As PageSettings = form.PrintDoc.DefaultPageSettings
         Assert.False(settings.Landscape)
