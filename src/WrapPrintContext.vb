@@ -489,7 +489,7 @@ Public Class WrapPrintContext
             Return -1
         End If
 
-        If OverlapWidth <> 0 AndAlso Not CType(value.OverlapWidth, Long) Then
+        If OverlapGoRound AndAlso Not value.OverlapGoRound Then
             Return 1
         End If
 
@@ -507,7 +507,7 @@ Public Class WrapPrintContext
             Return -1
         End If
 
-        If OverlapGoRound AndAlso Not CType(value.OverlapWidth, Long) Then
+        If OverlapGoRound AndAlso Not value.OverlapGoRound Then
             Return 1
         End If
 

@@ -39,6 +39,15 @@ Public Class WrapPrintImageControlTests
             Assert.True([option].PageCount >= 1, [option].ToString())
             Assert.Equal([option].PageCount, printer.GetPrintableMaxPage())
         Next
+
+        ' Of two overlap options with the same counts, the narrower overlap sorts first.
+        Dim narrow As WrapPrintContext = Context(2, 2, 4)
+        narrow.OverlapWidth = 10
+        Dim wide As WrapPrintContext = Context(2, 2, 4)
+        wide.OverlapWidth = 20
+        Assert.Equal(-1, narrow.CompareTo(wide))
+        Assert.Equal(1, wide.CompareTo(narrow))
+        Assert.Equal(0, wide.CompareTo(wide))
     End Sub
 
     ''' <summary>Red or blue: the colour of the first inked pixel of a row, from the left or the right.</summary>
