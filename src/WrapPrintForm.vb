@@ -849,6 +849,7 @@ Public Class WrapPrintForm
             ModeChageIfOptionSelected()
 
             WrapPrinter.SetOverlapGoRound(GoRoundCheck.Checked)
+            FrameCountInput.SetValueWithoutTrigger(WrapPrinter.GetFrameCount())
             Dim maxSizes As WrapPrintMaxSizes = WrapPrinter.GetMaxSizes()
             PageCountInput.UpperLimit = maxSizes.PageCount
             FrameCountInput.UpperLimit = maxSizes.FrameCount

@@ -143,6 +143,7 @@ Partial Public Class WrapPrintImageControl
         Me.CalcMaxPageCount()
         Me.CalcMaxSplitCount()
         Me.CalcMaxFrameCount()
+        Me.CalcMinFrameRemainder()
     End Sub
 
     Public Function GetPrintBounds() As Rectangle
@@ -319,6 +320,7 @@ Partial Public Class WrapPrintImageControl
         Me.CalcMaxPageCount()
         Me.CalcMaxSplitCount()
         Me.CalcMaxFrameCount()
+        Me.CalcMinFrameRemainder()
         Me.RefreshDrawingContext()
     End Sub
 
