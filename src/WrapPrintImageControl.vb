@@ -137,8 +137,8 @@ Partial Public Class WrapPrintImageControl
         Me.RefreshDrawingContext()
 
         ' The overlap limit comes first because the page and frame limits use the clamped
-        ' overlapWidth. The frame limit comes last because it reads the clamped pageCount and
-        ' splitCount.
+        ' overlapWidth. The frame limit follows because it reads the clamped pageCount and
+        ' splitCount, and the smallest fraction comes last because it adjusts the clamped frameCount.
         Me.CalcMaxOverlapWidth()
         Me.CalcMaxPageCount()
         Me.CalcMaxSplitCount()
