@@ -22,9 +22,9 @@ Public Class LimitedNumericInputBox
         Set(ByVal value As Integer)
             MyBase.MaxLength = value
             formatLength = value
-            ' The format length follows MaxLength but never exceeds 16.
-            If value > 16 Then
-                formatLength = 16
+            ' The format length follows MaxLength but never exceeds what FormatDouble supports.
+            If value > NumberFormatUtils.FORMAT_DOUBLE_MAX_SUPPORT_LENGTH Then
+                formatLength = NumberFormatUtils.FORMAT_DOUBLE_MAX_SUPPORT_LENGTH
             End If
         End Set
     End Property
@@ -91,7 +91,7 @@ Public Class LimitedNumericInputBox
 
     Private tmpValue As Double
     Private m_HoldValue As Double
-    Private formatLength As Object = 16
+    Private formatLength As Object = NumberFormatUtils.FORMAT_DOUBLE_MAX_SUPPORT_LENGTH
     Private whatLowerLimitSee As Double = Double.NegativeInfinity
     Private whatUpperLimitSee As Double = Double.PositiveInfinity
 

@@ -282,7 +282,7 @@ Public Class WrapPrintContext
 
             ' This is floating division. It rejects overlaps over a fifth of the page width, so
             ' 125 of 1000 passes and 250 does not.
-            If (width / printBounds.Width > 0.2) Then
+            If (width / printBounds.Width > MAX_OVERLAP_SCALE) Then
                 ' 一枚の幅の20%以上は捨てるので無駄
                 Return Nothing
             End If
@@ -397,7 +397,7 @@ Public Class WrapPrintContext
         '
         ' ** ページ数指定による、あたりを付けるロジック **
         ' ページ数指定による最大枚数を求め、「ページ数 , 最大枚数」  =>  「ページ数, 分割数, 最大枚数」を求める
-        For i As Integer = 1 To 5
+        For i As Integer = INITIAL_AT_LEAST_OPTION_PAGE_FROM To INITIAL_AT_LEAST_OPTION_PAGE_TO
             ' Page counts already reached by split are skipped, so options.Add below never meets a
             ' duplicate key.
             If options.ContainsKey(i) Then

@@ -622,7 +622,7 @@ Partial Public Class WrapPrintImageControl
 
     Private Sub CalcMaxOverlapWidth()
         ' One fifth of the draw width. For example, 500 gives 100.
-        maxOverlapWidth = drawBounds.Width * 0.2
+        maxOverlapWidth = drawBounds.Width * MAX_OVERLAP_SCALE
 
         If Me.maxOverlapWidth < Me.overlapWidth Then
             Me.overlapWidth = Me.maxOverlapWidth
