@@ -91,7 +91,7 @@ Public Class LimitedNumericInputBox
 
     Private tmpValue As Double
     Private m_HoldValue As Double
-    Private formatLength As Object = NumberFormatUtils.FORMAT_DOUBLE_MAX_SUPPORT_LENGTH
+    Private formatLength As Integer = NumberFormatUtils.FORMAT_DOUBLE_MAX_SUPPORT_LENGTH
     Private whatLowerLimitSee As Double = Double.NegativeInfinity
     Private whatUpperLimitSee As Double = Double.PositiveInfinity
 
