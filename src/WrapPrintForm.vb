@@ -273,14 +273,14 @@ Public Class WrapPrintForm
 
         PrintOptionCombo.Items.Add(item_mode_free)
 
-        Dim height As Integer
         Dim width As Integer
-        If Not WrapPrinter.GetImageSize(height, width) Then
+        Dim height As Integer
+        If Not WrapPrinter.GetImageSize(width, height) Then
             Return
         End If
 
         Dim print_area As Rectangle = WrapPrinter.GetPrintBounds()
-        Dim useful_options As List(Of WrapPrintContext) = LineUpInitialOptions(height, width, print_area)
+        Dim useful_options As List(Of WrapPrintContext) = LineUpInitialOptions(width, height, print_area)
         For Each [option] As WrapPrintContext In useful_options
             PrintOptionCombo.Items.Add(New ItemSelectedCallback(Of WrapPrintContext)([option], _
                 AddressOf PrintOptionSelected, Nothing))
