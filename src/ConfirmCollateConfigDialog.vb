@@ -6,7 +6,7 @@ Public Class ConfirmCollateConfigDialog
     ''' </summary>
     Public ConfirmCollate As ConfirmCollateEnum.ConfirmCollate = CType(-1, ConfirmCollateEnum.ConfirmCollate)
 
-    Private Sub UserConfigDialog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ConfirmCollateConfigDialog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' A stored value outside the list range leaves nothing selected rather than making
         ' SelectedIndex throw.
         If 0 <= CInt(My.Settings.ConfirmCollate) AndAlso _

@@ -898,7 +898,7 @@ Public Class WrapPrintForm
     ''' <summary>
     ''' The choice is saved right away and read again on each print.
     ''' </summary>
-    Private Sub UserConfigToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Private Sub ConfirmCollateOptionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles ConfirmCollateOptionToolStripMenuItem.Click
         Dim dlg As New ConfirmCollateConfigDialog()
         If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
