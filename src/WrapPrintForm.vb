@@ -180,7 +180,7 @@ Public Class WrapPrintForm
             FrameCountInput.UpperLimit = maxSizes.FrameCount
             SetMaxOverlapWidth(maxSizes.OverlapWidth)
 
-            'WarpPringter側で自動補正された値を取得し
+            'WrapPrinter側で自動補正された値を取得し
             'コントロールに適用する
             Dim final As WrapPrintContext = WrapPrinter.GetContext()
             PageCountInput.SetValueWithoutTrigger(final.PageCount)
@@ -438,7 +438,7 @@ Public Class WrapPrintForm
     ''' first, so the combo handler ignores this selection, and the mode is set here directly.
     ''' lastSelectedPrintOption is kept for later automatic selection.
     ''' </summary>
-    Private Sub ModeChageIfOptionSelected()
+    Private Sub ModeChangeIfOptionSelected()
         If mode = SettingMode.OptionSelect Then
             mode = SettingMode.Free
             PrintOptionCombo.SelectedItem = item_mode_free
@@ -511,12 +511,12 @@ Public Class WrapPrintForm
                 If Not (TypeOf (obj) Is ItemSelectedCallback(Of WrapPrintContext)) Then
                     Continue For
                 End If
-                Dim callben As ItemSelectedCallback(Of WrapPrintContext) = _
+                Dim callback As ItemSelectedCallback(Of WrapPrintContext) = _
                     CType(obj, ItemSelectedCallback(Of WrapPrintContext))
-                Dim currentOption As WrapPrintContext = callben.GetParam()
+                Dim currentOption As WrapPrintContext = callback.GetParam()
                 If nearOption Is Nothing Then
                     nearOption = currentOption
-                    nearCallback = callben
+                    nearCallback = callback
                 Else
                     nearOption = Me.lastSelectedPrintOption.NearContext _
                     (nearOption, currentOption)
@@ -524,7 +524,7 @@ Public Class WrapPrintForm
                     ' returned the candidate object itself, so on a tie the earlier winner is
                     ' kept.
                     If nearOption Is currentOption Then
-                        nearCallback = callben
+                        nearCallback = callback
                     End If
                 End If
             Next
@@ -687,22 +687,22 @@ Public Class WrapPrintForm
             Return
         End If
 
-        Dim short_marigins As New List(Of String)
+        Dim short_margins As New List(Of String)
 
         If short_left Then
-            short_marigins.Add(My.Resources.Label_Left)
+            short_margins.Add(My.Resources.Label_Left)
         End If
         If short_right Then
-            short_marigins.Add(My.Resources.Label_Right)
+            short_margins.Add(My.Resources.Label_Right)
         End If
         If short_top Then
-            short_marigins.Add(My.Resources.Label_Top)
+            short_margins.Add(My.Resources.Label_Top)
         End If
         If short_bottom Then
-            short_marigins.Add(My.Resources.Label_Bottom)
+            short_margins.Add(My.Resources.Label_Bottom)
         End If
 
-        Dim joined As String = String.Join(My.Resources.Label_Join, short_marigins.ToArray())
+        Dim joined As String = String.Join(My.Resources.Label_Join, short_margins.ToArray())
 
         Dim margin_strings As String = FormatMarginStrings(min_margins, My.Resources.Message_TooShortMargin_Min_Format)
         Dim message As String = String.Format( _
@@ -732,7 +732,7 @@ Public Class WrapPrintForm
         If insideDealing Then Return
         insideDealing = True
         Try
-            ModeChageIfOptionSelected()
+            ModeChangeIfOptionSelected()
             Select Case mode
                 Case SettingMode.Free
                     WrapPrinter.SetPageCount(CInt(value))
@@ -750,7 +750,7 @@ Public Class WrapPrintForm
         If insideDealing Then Return
         insideDealing = True
         Try
-            ModeChageIfOptionSelected()
+            ModeChangeIfOptionSelected()
             Select Case mode
                 Case SettingMode.Free
                     WrapPrinter.SetSplitCount(CInt(value))
@@ -797,7 +797,7 @@ Public Class WrapPrintForm
         If insideDealing Then Return
         insideDealing = True
         Try
-            ModeChageIfOptionSelected()
+            ModeChangeIfOptionSelected()
 
             WrapPrinter.SetFrameCount _
                 (value, Me.needToFallbackFrameCount, Me.frameCountFallbackValue)
@@ -818,7 +818,7 @@ Public Class WrapPrintForm
         If insideDealing Then Return
         insideDealing = True
         Try
-            ModeChageIfOptionSelected()
+            ModeChangeIfOptionSelected()
             Dim auto_fixed As Boolean
             Dim overlap As Integer
             If ScaleUtils.IsMetricAtStartup Then
@@ -846,7 +846,7 @@ Public Class WrapPrintForm
         If insideDealing Then Return
         insideDealing = True
         Try
-            ModeChageIfOptionSelected()
+            ModeChangeIfOptionSelected()
 
             WrapPrinter.SetOverlapGoRound(GoRoundCheck.Checked)
             FrameCountInput.SetValueWithoutTrigger(WrapPrinter.GetFrameCount())
@@ -890,9 +890,9 @@ Public Class WrapPrintForm
     Handles NewToolStripMenuItem.Click
         If RegistrationChecker.DoesBlock() Then Return
 
-        Dim wrapPringterProcess As New System.Diagnostics.Process
-        wrapPringterProcess.StartInfo.FileName = Application.ExecutablePath
-        wrapPringterProcess.Start()
+        Dim wrapPrinterProcess As New System.Diagnostics.Process
+        wrapPrinterProcess.StartInfo.FileName = Application.ExecutablePath
+        wrapPrinterProcess.Start()
     End Sub
 
     ''' <summary>
