@@ -100,19 +100,19 @@ Public Class WrapPrintContext
             ' Counts the whole page widths one strip spans when the image is scaled to the strip
             ' height. For example, height 724 with split 2 gives 362, ratio 10 gives 3620, and
             ' width 1023 gives 3.
-            Dim _1pageCount As Integer = CType(Int(rotatedWidth / printBounds.Width), Integer)
+            Dim pagesPerStrip As Integer = CType(Int(rotatedWidth / printBounds.Width), Integer)
 
             ' 4/3 keeps its fractional value for the strip height above, but becomes a split of 1
             ' here.
             Dim realSplit As Integer = CType(Math.Floor(splitCount), Integer)
 
             ' With fewer whole widths than strips, realFrame below would be 0.
-            If _1pageCount < realSplit Then
+            If pagesPerStrip < realSplit Then
                 Return Nothing
             End If
 
             ' 列数を並べた時のページ数を求める。
-            Dim realFrame As Integer = (_1pageCount \ realSplit) * realSplit
+            Dim realFrame As Integer = (pagesPerStrip \ realSplit) * realSplit
 
             Dim realPageCount As Integer = realFrame \ realSplit
 

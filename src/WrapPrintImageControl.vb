@@ -672,7 +672,7 @@ Partial Public Class WrapPrintImageControl
         g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
 
         '印刷中の幅から表示中の幅への倍率
-        Dim prevPreview As Single = dstPageBounds.Width / oneFrameRect.Width
+        Dim previewScale As Single = dstPageBounds.Width / oneFrameRect.Width
 
         Dim splitIndex As Integer
         For splitIndex = 1 To splitCount
@@ -707,9 +707,9 @@ Partial Public Class WrapPrintImageControl
             ' Strips are stacked at a pitch of frameDrawHeight plus frameMarginHeight, scaled to
             ' the destination.
             Dim dstRect As New RectangleF(dstPageBounds.Left, _
-                                          dstPageBounds.Top + (frameDrawHeight + frameMarginHeight) * (splitIndex - 1) * prevPreview, _
+                                          dstPageBounds.Top + (frameDrawHeight + frameMarginHeight) * (splitIndex - 1) * previewScale, _
                                           dstPageBounds.Width * frame, _
-                                          frameDrawHeight * prevPreview)
+                                          frameDrawHeight * previewScale)
 
             g.DrawImage(Me.drawImage, dstRect, srcRect, GraphicsUnit.Pixel)
         Next
