@@ -595,7 +595,7 @@ Public Class WrapPrintContext
         '
         ' すべての項目が均等なとき、オーバーラップが小さい方
         '
-        cp_frame = comp(CDbl(OverlapWidth), CDbl(a.OverlapWidth), CDbl(b.OverlapWidth))
+        cp_frame = comp(OverlapWidth, a.OverlapWidth, b.OverlapWidth)
         ' A full tie returns a.
         If (cp_frame <= 0) Then
             Return a

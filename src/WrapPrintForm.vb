@@ -94,8 +94,8 @@ Public Class WrapPrintForm
                 Me.WrapPrinter.SetPrintDocument(Me.PrintDoc)
 
                 'ラベルが置き換わるため計算後にする
-                Dim first_spacing As Integer = CInt(Me.FrameCountInput.Left - Me.FrameCountLabel.Right)
-                Dim second_spacing As Integer = CInt(Me.GoRoundCheck.Left - Me.OverlapWidthInput.Right)
+                Dim first_spacing As Integer = Me.FrameCountInput.Left - Me.FrameCountLabel.Right
+                Dim second_spacing As Integer = Me.GoRoundCheck.Left - Me.OverlapWidthInput.Right
 
                 Dim unit_str As String
 
@@ -109,8 +109,8 @@ Public Class WrapPrintForm
                 ' box are then moved to keep the gaps measured above.
                 Me.OverlapWidthLabel.Text &= "(" & unit_str & "):"
 
-                Me.OverlapWidthInput.Left = CInt(Me.OverlapWidthLabel.Right + first_spacing)
-                Me.GoRoundCheck.Left = CInt(Me.OverlapWidthInput.Right + second_spacing)
+                Me.OverlapWidthInput.Left = Me.OverlapWidthLabel.Right + first_spacing
+                Me.GoRoundCheck.Left = Me.OverlapWidthInput.Right + second_spacing
             Catch ex As System.Exception
                 Logger.CriticalLog(ex.ToString)
                 MsgBox(My.Resources.Message_Exception_At_WrapPrintForm_Load, _

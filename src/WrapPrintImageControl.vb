@@ -234,7 +234,7 @@ Partial Public Class WrapPrintImageControl
         Me.imageHeight = h
         ' For example, 1000/400 gives 2.5. Scaled widths are later derived as height times this
         ' ratio.
-        Me.imageRatio = CDbl(Me.imageWidth) / Me.imageHeight
+        Me.imageRatio = Me.imageWidth / Me.imageHeight
 
         Me.CalcMaxPageCount()
         Me.CalcMaxSplitCount()
@@ -337,7 +337,7 @@ Partial Public Class WrapPrintImageControl
             Exit Sub
         End If
 
-        Dim pageRatio As Double = CDbl(drawBounds.Width) / CDbl(drawBounds.Height)
+        Dim pageRatio As Double = drawBounds.Width / drawBounds.Height
         Dim ratio As Double = imageRatio / pageRatio
         pageCount = Int(ratio / (CDbl(splitCount) * CDbl(splitCount))) + 1
     End Sub
@@ -350,7 +350,7 @@ Partial Public Class WrapPrintImageControl
             Exit Sub
         End If
 
-        Dim pageRatio As Double = CDbl(drawBounds.Width) / CDbl(drawBounds.Height)
+        Dim pageRatio As Double = drawBounds.Width / drawBounds.Height
         Dim ratio As Double = imageRatio / pageRatio
         splitCount = Int(System.Math.Sqrt(ratio / pageCount)) + 1
     End Sub
@@ -448,7 +448,7 @@ Partial Public Class WrapPrintImageControl
                          & ", MarginBounds=" & e.MarginBounds.ToString)
 
         'MarginBoundsの位置を0,0に移動する
-        Dim printRectangle As RectangleF = CType(e.MarginBounds, RectangleF)
+        Dim printRectangle As RectangleF = e.MarginBounds
         ' DrawPage gets a rectangle of the margin size placed at the Graphics origin.
         printRectangle.Offset(-printRectangle.Left, -printRectangle.Top)
 
@@ -531,7 +531,7 @@ Partial Public Class WrapPrintImageControl
             '横幅の計算
             Dim w As Integer = drawBounds.Width - overlapWidth
             ' For example, (2100 - 20) / (500 - 20) = 4.33, which rounds up to 5 sheets.
-            maxPageCount = Math.Ceiling(CDbl(h) / CDbl(w))
+            maxPageCount = Math.Ceiling(h / w)
 
             'DrawBounds幅がオーバーラップより狭い場合
             If maxPageCount <= 0 Then maxPageCount = 1
@@ -695,9 +695,8 @@ Partial Public Class WrapPrintImageControl
             ' second copy.
             If overlap_go_round = False Then
                 'PageBounds幅にキャンセルされる場合。
-                Dim calcImageWidth As Integer = Me.imageWidth
-                If calcImageWidth < srcToPoint Then
-                    srcWidth = calcImageWidth - srcPosX
+                If Me.imageWidth < srcToPoint Then
+                    srcWidth = Me.imageWidth - srcPosX
                     ' frame shrinks so the destination width stays proportional to the clipped
                     ' source.
                     frame = srcWidth / imageWidthPerFrame
