@@ -37,13 +37,13 @@ Public Class LimitedNumericInputBox
         Set(ByVal value As Double)
             m_LowerLimit = value
             Try
-                ' whatLowerLimitSee is the limit as it reads after formatting. A parse failure
+                ' shownLowerLimit is the limit as it reads after formatting. A parse failure
                 ' falls back to the raw limit.
-                whatLowerLimitSee = Double.Parse(NumberFormatUtils.FormatDouble(m_LowerLimit, formatLength))
+                shownLowerLimit = Double.Parse(NumberFormatUtils.FormatDouble(m_LowerLimit, formatLength))
             Catch ex As Exception
-                whatLowerLimitSee = m_LowerLimit
+                shownLowerLimit = m_LowerLimit
             End Try
-            If m_HoldValue < whatLowerLimitSee Then
+            If m_HoldValue < shownLowerLimit Then
                 ' With empty text the hold value moves silently. Otherwise the text is rewritten
                 ' to the limit, and OnTextChanged raises ValueChanged at once.
                 If Me.Text = String.Empty Then
@@ -51,7 +51,7 @@ Public Class LimitedNumericInputBox
                 Else
                     immediateAction = True
                     Try
-                        Me.Text = NumberFormatUtils.FormatDouble(whatLowerLimitSee, formatLength)
+                        Me.Text = NumberFormatUtils.FormatDouble(shownLowerLimit, formatLength)
                     Finally
                         immediateAction = False
                     End Try
@@ -69,17 +69,17 @@ Public Class LimitedNumericInputBox
         Set(ByVal value As Double)
             m_UpperLimit = value
             Try
-                whatUpperLimitSee = Double.Parse(NumberFormatUtils.FormatDouble(m_UpperLimit, formatLength))
+                shownUpperLimit = Double.Parse(NumberFormatUtils.FormatDouble(m_UpperLimit, formatLength))
             Catch ex As Exception
-                whatUpperLimitSee = m_UpperLimit
+                shownUpperLimit = m_UpperLimit
             End Try
-            If whatUpperLimitSee < m_HoldValue Then
+            If shownUpperLimit < m_HoldValue Then
                 If Me.Text = String.Empty Then
                     m_HoldValue = value
                 Else
                     immediateAction = True
                     Try
-                        Me.Text = NumberFormatUtils.FormatDouble(whatUpperLimitSee, formatLength)
+                        Me.Text = NumberFormatUtils.FormatDouble(shownUpperLimit, formatLength)
                     Finally
                         immediateAction = False
                     End Try
@@ -92,8 +92,8 @@ Public Class LimitedNumericInputBox
     Private tmpValue As Double
     Private m_HoldValue As Double
     Private formatLength As Integer = NumberFormatUtils.FORMAT_DOUBLE_MAX_SUPPORT_LENGTH
-    Private whatLowerLimitSee As Double = Double.NegativeInfinity
-    Private whatUpperLimitSee As Double = Double.PositiveInfinity
+    Private shownLowerLimit As Double = Double.NegativeInfinity
+    Private shownUpperLimit As Double = Double.PositiveInfinity
 
     Public Property NormalColor() As Color
         Get
@@ -185,10 +185,10 @@ Public Class LimitedNumericInputBox
             ' The displayed-limit checks must come before the range checks. The formatted limit
             ' can lie just outside the raw limit, and typing exactly the shown text must count as
             ' valid and map to the exact limit.
-            If tmpValue = whatLowerLimitSee Then
+            If tmpValue = shownLowerLimit Then
                 tmpValue = m_LowerLimit
                 valid = True
-            ElseIf tmpValue = whatUpperLimitSee Then
+            ElseIf tmpValue = shownUpperLimit Then
                 tmpValue = m_UpperLimit
                 valid = True
             ElseIf tmpValue < m_LowerLimit Then
