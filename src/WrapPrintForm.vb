@@ -599,6 +599,11 @@ Public Class WrapPrintForm
             Dim maxSizes As WrapPrintMaxSizes = WrapPrinter.GetMaxSizes()
             PageCountInput.UpperLimit = maxSizes.PageCount
             FrameCountInput.UpperLimit = maxSizes.FrameCount
+            ' The new width can move the frame count to its smallest fraction. Before an image there
+            ' is no count, and the box stays empty.
+            If FrameCountInput.HoldValue <> WrapPrinter.GetFrameCount() Then
+                FrameCountInput.SetValueWithoutTrigger(WrapPrinter.GetFrameCount())
+            End If
             SetMaxOverlapWidth(maxSizes.OverlapWidth)
         Finally
             insideDealing = False

@@ -199,6 +199,7 @@ Partial Public Class WrapPrintImageControl
         Me.CalcMaxPageCount()
         Me.CalcMaxSplitCount()
         Me.CalcMaxFrameCount()
+        Me.CalcMinFrameRemainder()
         Me.RefreshDrawingContext()
     End Sub
 
